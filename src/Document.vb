@@ -1,0 +1,218 @@
+Imports Microsoft.VisualBasic
+Imports System
+Imports System.Drawing
+Imports System.Text
+Imports System.Threading
+
+''' <summary>
+''' Handlers may set cancel to True, and the flag is passed by reference back through
+''' md_OnOCRProgress.
+''' </summary>
+Public Delegate Sub ProgressChangedEventHandler(ByVal progress As Integer, ByRef cancel As Boolean)
+''' <summary>
+''' 图像OCR处理后的结果文档
+''' </summary>
+Public Class Document
+	Implements IDisposable
+	''' <summary>
+	''' 待识别的文件名
+	''' </summary>
+	Private _fileName As String
+	''' <summary>
+	''' 标志当前识别类是否完成了初始化操作
+	''' </summary>
+	Private _initialized As Boolean
+	''' <summary>
+	''' 识别所使用的语言
+	''' </summary>
+	Private _language As Language
+	Private _lastLineId As Integer = -1
+	Private _lastRegionId As Integer = -1
+	Private _md As MODI.Document
+	Private _pages As Page()
+	Public Event ProgressChanged As ProgressChangedEventHandler
+	''' <summary>
+	''' 用指定OCR模式创建识别类
+	''' </summary>
+	''' <param name="tifFileName">TIF文件名</param>
+	''' <param name="language">所采用的语言解析器</param>
+	Public Sub New(ByVal tifFileName As String, ByVal language As Language)
+		' Checked first, so a missing engine is reported before any argument error.
+		If Not ModiInstalled Then
+			Throw New Exception("MODI Not Found.")
+		End If
+		' The extension test ignores case, so "SCAN.TIF" passes; a null or blank name, or one
+		' with another extension, is rejected before anything is stored.
+		If tifFileName Is Nothing OrElse tifFileName.Trim() = "" OrElse (Not tifFileName.ToLower().EndsWith(".tif") AndAlso Not tifFileName.ToLower().EndsWith(".tiff")) Then
+			Throw New ArgumentException("Not a Tiff Format")
+		End If
+		Me._fileName = tifFileName
+		Me._language = language
+	End Sub
+
+	''' <summary>
+	''' 释放所有数据资源
+	''' </summary>
+	Public Sub Dispose() Implements IDisposable.Dispose
+		' Only drops the file name and page references; no other state is reset.
+		Me._fileName = Nothing
+		Me._pages = Nothing
+	End Sub
+
+	''' <summary>
+	''' 获取指定图片和范围内的文本内容
+	''' </summary>
+	''' <param name="imageIndex">第几张图片</param>
+	''' <param name="rect">指定的范围</param>
+	Public Function GetTextAt(ByVal imageIndex As Integer, ByVal rect As Rectangle) As String
+		' imageIndex is a zero-based index into Pages. A word is kept if its rectangle
+		' overlaps rect at all, even partly.
+		Return Pages(imageIndex).Layout.GetRectLayout(rect).Text
+	End Function
+
+	''' <summary>
+	''' 刷新当前识别进度的内容
+	''' </summary>
+	Private Sub md_OnOCRProgress(ByVal Progress As Integer, ByRef Cancel As Boolean)
+		RaiseEvent ProgressChanged(Progress, Cancel)
+	End Sub
+
+	''' <summary>
+	''' 优化处理所识别的文本，将可能中断的文本重新组合
+	''' </summary>
+	Public Sub Optimize()
+		' The word, line and region counters sit outside the page loop, so ids keep rising
+		' across pages instead of restarting at 1.
+		Dim wordId As Integer = 0
+		Dim lineId As Integer = 0
+		Dim regionId As Integer = 0
+		Dim iPage As Integer = 0
+		'每一页构建一套信息
+		While iPage < Pages.Length
+			Dim page As Page = Pages(iPage)
+			Dim layout As Layout = page.Layout
+			Dim words As New ArrayList()
+			Dim lines As New ArrayList()
+			Dim regions As New ArrayList()
+			Dim textBuilder As New StringBuilder()
+			' -1 means no word has been accepted on this page yet; this relies on the engine
+			' never reporting -1 as a line or region id.
+			Dim lastLineId As Integer = -1
+			Dim lastRegionId As Integer = -1
+			Dim lastWord As Word = Nothing
+			Dim line As Line = Nothing
+			Dim region As Region = Nothing
+			Dim i As Integer = 0
+			'遍历每一个文字
+			While i < page.Layout.Words.Length
+				Dim _w As Word = page.Layout.Words(i)
+				Dim _r As Rectangle = _w.Rect
+				'如果文字无效，就跳过
+				If Not OCRUtility.WordValid(_w) Then
+					i += 1
+					Continue While
+				ElseIf lastLineId <> -1 AndAlso lastRegionId <> -1 AndAlso (_w.LineId <> lastLineId OrElse _w.RegionId <> lastRegionId) Then
+					textBuilder.Append(ControlChars.CrLf)
+				End If
+				'修改行编号
+				If _w.LineId <> lastLineId Then
+					lastLineId = _w.LineId
+					' Interlocked.Increment returns the new value and lineId - 1 is then the
+					' old one, so Max yields the new id: 1, 2, 3 and so on.
+					line = New Line(layout, Math.Max(Interlocked.Increment(lineId), lineId - 1))
+					lines.Add(line)
+				End If
+				If _w.RegionId <> lastRegionId Then
+					lastRegionId = _w.RegionId
+					region = New Region(layout, Math.Max(Interlocked.Increment(regionId), regionId - 1))
+					regions.Add(region)
+				End If
+				line.SetRect(_r)
+				region.SetRect(_r)
+				' Compares with the raw previous word, which may have been skipped as invalid.
+				If i > 0 Then
+					If page.Layout.Words(i - 1).LineId <> _w.LineId Then
+						region._text += ControlChars.CrLf
+					End If
+				End If
+				'附加新识别的文字
+				If OCRUtility.TextAnsi(_w.Text) Then
+					line._text += (If(line._text.Length = 0, "", " ") & _w.Text)
+					region._text += (If(region._text.Length = 0, "", " ") & _w.Text)
+					Dim _t As String = textBuilder.ToString()
+					textBuilder.Append((If(_t.Length = 0 OrElse _t.EndsWith(ControlChars.CrLf), "", " ")) & _w.Text)
+				Else
+					line._text += _w.Text
+					region._text += _w.Text
+					textBuilder.Append(_w.Text)
+				End If
+
+				' The copy takes the new sequential line and region ids, not the engine's, so
+				' Word.LineId matches Line.LineId in the rebuilt layout.
+				lastWord = New Word(layout, Math.Max(Interlocked.Increment(wordId), wordId - 1))
+				lastWord._lineId = line.LineId
+				lastWord._recognitionConfidence = _w.RecognitionConfidence
+				lastWord._rect = _w.Rect
+				lastWord._regionId = region.RegionId
+				lastWord._text = _w.Text
+
+				words.Add(lastWord)
+				' Adds to the existing totals on the layout, which are not reset first.
+				layout._numWords += 1
+				layout._numChars += _w.Text.Length
+
+				i += 1
+			End While
+
+			' The old arrays are replaced only after every word is read, because the loop
+			' reads page.Layout.Words throughout.
+			layout._words = CType(words.ToArray(GetType(Word)), Word())
+			layout._lines = CType(lines.ToArray(GetType(Line)), Line())
+			layout._regions = CType(regions.ToArray(GetType(Region)), Region())
+			layout._text = textBuilder.ToString()
+
+			iPage += 1
+		End While
+	End Sub
+
+	''' <summary>
+	''' 获取MODI是否已安装
+	''' </summary>
+	Public Shared ReadOnly Property ModiInstalled() As Boolean
+		Get
+			' False makes the lookup return Nothing instead of throwing when the ProgID is not
+			' registered.
+			Return Not (System.Type.GetTypeFromProgID("MODI.Document", False) Is Nothing)
+		End Get
+	End Property
+
+	''' <summary>
+	''' 获取所有页面的识别信息
+	''' </summary>
+	Public ReadOnly Property Pages() As Page()
+		Get
+			' Throws until _initialized is set, so every member that reads Pages does the
+			' same.
+			If Not Me._initialized Then
+				Throw New Exception("NotInitializedException")
+			Else
+				Return Me._pages
+			End If
+		End Get
+	End Property
+
+	''' <summary>
+	''' 获取解析器的文字内容
+	''' </summary>
+	Public ReadOnly Property Text() As String
+		Get
+			' Page texts are joined with no separator between pages.
+			Dim result As String = ""
+			For Each p As Page In Me.Pages
+				result += p.Layout.Text
+			Next
+			Return result
+		End Get
+	End Property
+
+End Class

@@ -181,8 +181,17 @@ Public Class Document
 	Public Shared ReadOnly Property ModiInstalled() As Boolean
 		Get
 			' False makes the lookup return Nothing instead of throwing when the ProgID is not
-			' registered.
-			Return Not (System.Type.GetTypeFromProgID("MODI.Document", False) Is Nothing)
+			' registered. A runtime with no COM throws instead; there CreateObject answers,
+			' and fails when no class has that ProgID.
+			Try
+				Return Not (System.Type.GetTypeFromProgID("MODI.Document", False) Is Nothing)
+			Catch ex As NotImplementedException
+				Try
+					Return Not (CreateObject("MODI.Document") Is Nothing)
+				Catch
+					Return False
+				End Try
+			End Try
 		End Get
 	End Property
 

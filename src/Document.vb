@@ -71,6 +71,46 @@ Public Class Document
 	End Function
 
 	''' <summary>
+	''' 识别文件的每一页，生成页面信息
+	''' </summary>
+	Public Sub Initialize()
+		Me._md = New MODI.Document()
+		AddHandler Me._md.OnOCRProgress, AddressOf md_OnOCRProgress
+		Me._md.Create(Me._fileName)
+		Me._md.OCR(Me._language)
+		Dim pages As New ArrayList()
+		For Each image As MODI.Image In Me._md.Images
+			Dim page As New Page(Me, pages.Count)
+			page._width = image.PixelWidth
+			page._height = image.PixelHeight
+			page._picture = image.Picture
+			page._layout = New Layout(page)
+			page._layout._language = image.Layout.Language
+			page._layout._numWords = image.Layout.NumWords
+			page._layout._numChars = image.Layout.NumChars
+			page._layout._text = image.Layout.Text
+			Dim words As New ArrayList()
+			For Each w As MODI.Word In image.Layout.Words
+				Dim word As New Word(page._layout, w.Id)
+				word._lineId = w.LineId
+				word._regionId = w.RegionId
+				word._recognitionConfidence = w.RecognitionConfidence
+				word._text = w.Text
+				' A word may come in several boxes; its Rect covers them all.
+				For Each r As MODI.Rect In w.Rects
+					Dim box As Rectangle = Rectangle.FromLTRB(r.Left, r.Top, r.Right, r.Bottom)
+					word._rect = If(word._rect.IsEmpty, box, Rectangle.Union(word._rect, box))
+				Next
+				words.Add(word)
+			Next
+			page._layout._words = CType(words.ToArray(GetType(Word)), Word())
+			pages.Add(page)
+		Next
+		Me._pages = CType(pages.ToArray(GetType(Page)), Page())
+		Me._initialized = True
+	End Sub
+
+	''' <summary>
 	''' 刷新当前识别进度的内容
 	''' </summary>
 	Private Sub md_OnOCRProgress(ByVal Progress As Integer, ByRef Cancel As Boolean)

@@ -131,6 +131,8 @@ Public Class Document
 		While iPage < Pages.Length
 			Dim page As Page = Pages(iPage)
 			Dim layout As Layout = page.Layout
+			layout._numWords = 0
+			layout._numChars = 0
 			Dim words As New ArrayList()
 			Dim lines As New ArrayList()
 			Dim regions As New ArrayList()
@@ -169,11 +171,9 @@ Public Class Document
 				End If
 				line.SetRect(_r)
 				region.SetRect(_r)
-				' Compares with the raw previous word, which may have been skipped as invalid.
-				If i > 0 Then
-					If page.Layout.Words(i - 1).LineId <> _w.LineId Then
-						region._text += ControlChars.CrLf
-					End If
+				' An empty line has just started; a line break parts it from the region's text.
+				If region._text.Length > 0 AndAlso line._text.Length = 0 Then
+					region._text += ControlChars.CrLf
 				End If
 				'附加新识别的文字
 				If OCRUtility.TextAnsi(_w.Text) Then
@@ -197,7 +197,7 @@ Public Class Document
 				lastWord._text = _w.Text
 
 				words.Add(lastWord)
-				' Adds to the existing totals on the layout, which are not reset first.
+				' The totals were reset above, so they count the kept words only.
 				layout._numWords += 1
 				layout._numChars += _w.Text.Length
 

@@ -71,12 +71,9 @@ If _w.RegionId <> lastRegionId Then
 End If
 line.SetRect(_w.Rect)
 region.SetRect(_w.Rect)
-' Uses the raw previous word, which may lie outside rect or be invalid, so a
-' region can begin with a line break.
-If i > 0 Then
-	If currentPage.Layout.Words(i - 1).LineId <> _w.LineId Then
-		region._text += ControlChars.CrLf
-	End If
+' An empty line has just started; a line break parts it from the region's text.
+If region._text.Length > 0 AndAlso line._text.Length = 0 Then
+	region._text += ControlChars.CrLf
 End If
 ' Same joining rule as Document.Optimize: spaces go only between Latin-1 words.
 If OCRUtility.TextAnsi(_w.Text) Then

@@ -85,6 +85,8 @@ Public Class DocumentTests
         document.Optimize()
         Dim first As Layout = document.Pages(0).Layout
         Assert.Equal("中文" & vbCrLf & "LAZY DOG JUMPS", first.Text)
+        Assert.Equal(5, first.NumWords)
+        Assert.Equal(14, first.NumChars)
         Assert.Equal({1, 2}, Array.ConvertAll(first.Lines, Function(l) l.LineId))
         Assert.Equal("LAZY DOG JUMPS", first.Lines(1).Text)
         Assert.True(first.Lines(0).Rect.Contains(first.Words(1).Rect))

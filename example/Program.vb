@@ -17,9 +17,6 @@ Module Program
                 Console.WriteLine("Text at " & args(2) & ":" & vbCrLf & document.GetTextAt(0, New Rectangle(r(0), r(1), r(2), r(3))))
                 document.Optimize()
                 Console.WriteLine("Optimized text:" & vbCrLf & document.Text)
-                For Each page As Page In document.Pages
-                    Console.WriteLine("Page " & page.PageId & ": " & page.Layout.Lines.Length & " lines, " & page.Layout.Regions.Length & " regions")
-                Next
             End Using
             Return 0
         Catch ex As Exception

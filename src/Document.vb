@@ -2,7 +2,6 @@ Imports Microsoft.VisualBasic
 Imports System
 Imports System.Drawing
 Imports System.Text
-Imports System.Threading
 
 ''' <summary>
 ''' Handlers may set cancel to True, and the flag is passed by reference back through
@@ -159,14 +158,14 @@ Public Class Document
 				'修改行编号
 				If _w.LineId <> lastLineId Then
 					lastLineId = _w.LineId
-					' Interlocked.Increment returns the new value and lineId - 1 is then the
-					' old one, so Max yields the new id: 1, 2, 3 and so on.
-					line = New Line(layout, Math.Max(Interlocked.Increment(lineId), lineId - 1))
+					lineId += 1
+					line = New Line(layout, lineId)
 					lines.Add(line)
 				End If
 				If _w.RegionId <> lastRegionId Then
 					lastRegionId = _w.RegionId
-					region = New Region(layout, Math.Max(Interlocked.Increment(regionId), regionId - 1))
+					regionId += 1
+					region = New Region(layout, regionId)
 					regions.Add(region)
 				End If
 				line.SetRect(_r)
@@ -189,7 +188,8 @@ Public Class Document
 
 				' The copy takes the new sequential line and region ids, not the engine's, so
 				' Word.LineId matches Line.LineId in the rebuilt layout.
-				lastWord = New Word(layout, Math.Max(Interlocked.Increment(wordId), wordId - 1))
+				wordId += 1
+				lastWord = New Word(layout, wordId)
 				lastWord._lineId = line.LineId
 				lastWord._recognitionConfidence = _w.RecognitionConfidence
 				lastWord._rect = _w.Rect

@@ -2,7 +2,6 @@ Imports Microsoft.VisualBasic
 Imports System.Collections
 Imports System.Drawing
 Imports System.Text
-Imports System.Threading
 
 ''' <summary>
 ''' 按页的文字分布信息
@@ -61,12 +60,14 @@ ElseIf lastLineId <> -1 AndAlso lastRegionId <> -1 AndAlso (_w.LineId <> lastLin
 End If
 If _w.LineId <> lastLineId Then
 	lastLineId = _w.LineId
-	line = New Line(result, Math.Max(Interlocked.Increment(lineId), lineId - 1))
+	lineId += 1
+	line = New Line(result, lineId)
 	lines.Add(line)
 End If
 If _w.RegionId <> lastRegionId Then
 	lastRegionId = _w.RegionId
-	region = New Region(result, Math.Max(Interlocked.Increment(regionId), regionId - 1))
+	regionId += 1
+	region = New Region(result, regionId)
 	regions.Add(region)
 End If
 line.SetRect(_w.Rect)
@@ -87,7 +88,8 @@ Else
 	textBuilder.Append(_w.Text)
 End If
 
-lastWord = New Word(result, Math.Max(Interlocked.Increment(wordId), wordId - 1))
+wordId += 1
+lastWord = New Word(result, wordId)
 lastWord._lineId = line.LineId
 lastWord._recognitionConfidence = _w.RecognitionConfidence
 lastWord._rect = _w.Rect

@@ -146,44 +146,43 @@ Public Class Document
 			Dim i As Integer = 0
 			'遍历每一个文字
 			While i < page.Layout.Words.Length
-				Dim _w As Word = page.Layout.Words(i)
-				Dim _r As Rectangle = _w.Rect
+				Dim word As Word = page.Layout.Words(i)
 				'如果文字无效，就跳过
-				If Not OCRUtility.WordValid(_w) Then
+				If Not OCRUtility.WordValid(word) Then
 					i += 1
 					Continue While
-				ElseIf lastLineId <> -1 AndAlso lastRegionId <> -1 AndAlso (_w.LineId <> lastLineId OrElse _w.RegionId <> lastRegionId) Then
+				ElseIf lastLineId <> -1 AndAlso lastRegionId <> -1 AndAlso (word.LineId <> lastLineId OrElse word.RegionId <> lastRegionId) Then
 					textBuilder.Append(ControlChars.CrLf)
 				End If
 				'修改行编号
-				If _w.LineId <> lastLineId Then
-					lastLineId = _w.LineId
+				If word.LineId <> lastLineId Then
+					lastLineId = word.LineId
 					lineId += 1
 					line = New Line(layout, lineId)
 					lines.Add(line)
 				End If
-				If _w.RegionId <> lastRegionId Then
-					lastRegionId = _w.RegionId
+				If word.RegionId <> lastRegionId Then
+					lastRegionId = word.RegionId
 					regionId += 1
 					region = New Region(layout, regionId)
 					regions.Add(region)
 				End If
-				line.SetRect(_r)
-				region.SetRect(_r)
+				line.SetRect(word.Rect)
+				region.SetRect(word.Rect)
 				' An empty line has just started; a line break parts it from the region's text.
 				If region._text.Length > 0 AndAlso line._text.Length = 0 Then
 					region._text += ControlChars.CrLf
 				End If
 				'附加新识别的文字
-				If OCRUtility.TextAnsi(_w.Text) Then
-					line._text += (If(line._text.Length = 0, "", " ") & _w.Text)
-					region._text += (If(region._text.Length = 0, "", " ") & _w.Text)
-					Dim _t As String = textBuilder.ToString()
-					textBuilder.Append((If(_t.Length = 0 OrElse _t.EndsWith(ControlChars.CrLf), "", " ")) & _w.Text)
+				If OCRUtility.TextAnsi(word.Text) Then
+					line._text += (If(line._text.Length = 0, "", " ") & word.Text)
+					region._text += (If(region._text.Length = 0, "", " ") & word.Text)
+					Dim textSoFar As String = textBuilder.ToString()
+					textBuilder.Append((If(textSoFar.Length = 0 OrElse textSoFar.EndsWith(ControlChars.CrLf), "", " ")) & word.Text)
 				Else
-					line._text += _w.Text
-					region._text += _w.Text
-					textBuilder.Append(_w.Text)
+					line._text += word.Text
+					region._text += word.Text
+					textBuilder.Append(word.Text)
 				End If
 
 				' The copy takes the new sequential line and region ids, not the engine's, so
@@ -191,15 +190,15 @@ Public Class Document
 				wordId += 1
 				lastWord = New Word(layout, wordId)
 				lastWord._lineId = line.LineId
-				lastWord._recognitionConfidence = _w.RecognitionConfidence
-				lastWord._rect = _w.Rect
+				lastWord._recognitionConfidence = word.RecognitionConfidence
+				lastWord._rect = word.Rect
 				lastWord._regionId = region.RegionId
-				lastWord._text = _w.Text
+				lastWord._text = word.Text
 
 				words.Add(lastWord)
 				' The totals were reset above, so they count the kept words only.
 				layout._numWords += 1
-				layout._numChars += _w.Text.Length
+				layout._numChars += word.Text.Length
 
 				i += 1
 			End While

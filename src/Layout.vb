@@ -50,56 +50,56 @@ Dim regions As New ArrayList()
 
 
 For i As Integer = 0 To currentPage.Layout.Words.Length - 1
-Dim _w As Word = currentPage.Layout.Words(i)
+Dim word As Word = currentPage.Layout.Words(i)
 ' Rectangle.Intersect returns Rectangle.Empty when the two do not overlap; partial
 ' overlap is enough to include a word.
-If Not OCRUtility.WordValid(_w) OrElse Rectangle.Intersect(rect, _w.Rect) = Rectangle.Empty Then
+If Not OCRUtility.WordValid(word) OrElse Rectangle.Intersect(rect, word.Rect) = Rectangle.Empty Then
 	Continue For
-ElseIf lastLineId <> -1 AndAlso lastRegionId <> -1 AndAlso (_w.LineId <> lastLineId OrElse _w.RegionId <> lastRegionId) Then
+ElseIf lastLineId <> -1 AndAlso lastRegionId <> -1 AndAlso (word.LineId <> lastLineId OrElse word.RegionId <> lastRegionId) Then
 	textBuilder.Append(ControlChars.CrLf)
 End If
-If _w.LineId <> lastLineId Then
-	lastLineId = _w.LineId
+If word.LineId <> lastLineId Then
+	lastLineId = word.LineId
 	lineId += 1
 	line = New Line(result, lineId)
 	lines.Add(line)
 End If
-If _w.RegionId <> lastRegionId Then
-	lastRegionId = _w.RegionId
+If word.RegionId <> lastRegionId Then
+	lastRegionId = word.RegionId
 	regionId += 1
 	region = New Region(result, regionId)
 	regions.Add(region)
 End If
-line.SetRect(_w.Rect)
-region.SetRect(_w.Rect)
+line.SetRect(word.Rect)
+region.SetRect(word.Rect)
 ' An empty line has just started; a line break parts it from the region's text.
 If region._text.Length > 0 AndAlso line._text.Length = 0 Then
 	region._text += ControlChars.CrLf
 End If
 ' Same joining rule as Document.Optimize: spaces go only between Latin-1 words.
-If OCRUtility.TextAnsi(_w.Text) Then
-	line._text += (If(line._text.Length = 0, "", " ") & _w.Text)
-	region._text += (If(region._text.Length = 0, "", " ") & _w.Text)
-	Dim _t As String = textBuilder.ToString()
-	textBuilder.Append((If(_t.Length = 0 OrElse _t.EndsWith(ControlChars.CrLf), "", " ")) & _w.Text)
+If OCRUtility.TextAnsi(word.Text) Then
+	line._text += (If(line._text.Length = 0, "", " ") & word.Text)
+	region._text += (If(region._text.Length = 0, "", " ") & word.Text)
+	Dim textSoFar As String = textBuilder.ToString()
+	textBuilder.Append((If(textSoFar.Length = 0 OrElse textSoFar.EndsWith(ControlChars.CrLf), "", " ")) & word.Text)
 Else
-	line._text += _w.Text
-	region._text += _w.Text
-	textBuilder.Append(_w.Text)
+	line._text += word.Text
+	region._text += word.Text
+	textBuilder.Append(word.Text)
 End If
 
 wordId += 1
 lastWord = New Word(result, wordId)
 lastWord._lineId = line.LineId
-lastWord._recognitionConfidence = _w.RecognitionConfidence
-lastWord._rect = _w.Rect
+lastWord._recognitionConfidence = word.RecognitionConfidence
+lastWord._rect = word.Rect
 lastWord._regionId = region.RegionId
-lastWord._text = _w.Text
+lastWord._text = word.Text
 
 words.Add(lastWord)
 ' Counts cover only the included words; NumChars is the sum of their Text lengths.
 result._numWords += 1
-result._numChars += _w.Text.Length
+result._numChars += word.Text.Length
 
 Next
 

@@ -1,6 +1,4 @@
 Imports Microsoft.VisualBasic
-Imports System.Text
-Imports Unicode = System.Text.Encoding
 
 ''' <summary>
 ''' 识别用的连续工具
@@ -13,7 +11,7 @@ Public Class OCRUtility
         ' True only when every character is at most U+00FF; an empty string gives True. "café"
         ' passes, "中" fails.
         For Each c As Char In word
-            If c < ControlChars.NullChar OrElse c > ChrW(&HFFI) Then
+            If c > ChrW(&HFF) Then
                 Return False
             End If
         Next

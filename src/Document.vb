@@ -223,10 +223,10 @@ Public Class Document
 			' registered. A runtime with no COM throws instead; there CreateObject answers,
 			' and fails when no class has that ProgID.
 			Try
-				Return Not (System.Type.GetTypeFromProgID("MODI.Document", False) Is Nothing)
+				Return Type.GetTypeFromProgID("MODI.Document", False) IsNot Nothing
 			Catch ex As NotImplementedException
 				Try
-					Return Not (CreateObject("MODI.Document") Is Nothing)
+					Return CreateObject("MODI.Document") IsNot Nothing
 				Catch
 					Return False
 				End Try

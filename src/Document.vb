@@ -25,8 +25,6 @@ Public Class Document
 	''' 识别所使用的语言
 	''' </summary>
 	Private _language As Language
-	Private _lastLineId As Integer = -1
-	Private _lastRegionId As Integer = -1
 	Private _md As MODI.Document
 	Private _pages As Page()
 	Public Event ProgressChanged As ProgressChangedEventHandler
